@@ -1,0 +1,7 @@
+Namespace Utilidades
+    ''' <summary>
+    ''' The form only constructs it.
+    ''' </summary>
+    Public Class VariablesIniciales
+    End Class
+End Namespace
