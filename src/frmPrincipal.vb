@@ -113,11 +113,12 @@ Public Class frmPrincipal
         ' row exists.
         carga_linea1()
         PantallaInicial()
+        tmrIdiomas.Enabled = True
 
     End Sub
 
     Public Sub PantallaInicial()
-        If BasedeDatos.Contains("Informatica") Then
+        If BasedeDatos.Contains("INFORMATICA") Then
             Frame4.Visible = False
         End If
 
@@ -360,6 +361,8 @@ Public Class frmPrincipal
 
 
         InitializeComponent()
+        AddHandler txtLinea1.GotFocus, AddressOf Control_GotFocus
+        AddHandler txtLinea1.LostFocus, AddressOf Control_LostFocus
         objColor.ColorearFormulario(Me)
         Dim tamañoTexto As System.Drawing.Size
         objTamaño.ObtenerDimensiones(anchoOriginal, altoOriginal)
