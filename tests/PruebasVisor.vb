@@ -6,7 +6,6 @@ Public Class PruebasVisor
 
     <Test> Public Sub AceptarMuestraElTextoEnElVisorYLoGuarda()
         Dim script = IO.Path.Combine(Application.StartupPath, "../../../../stubs/visor-display.sh")
-        IO.File.Delete("/tmp/visor-prueba")
         Dim visor = New Diagnostics.Process With {.StartInfo = New Diagnostics.ProcessStartInfo("sh", script & " /tmp/visor-prueba") With {.UseShellExecute = False, .RedirectStandardOutput = True}}
         visor.Start()
         Try
@@ -22,7 +21,7 @@ Public Class PruebasVisor
                                                   End Sub)
             lector.Start()
             Dim limite = Now.AddSeconds(5)
-            While Not IO.File.Exists("/tmp/visor-prueba") And Now < limite
+            While Not IO.File.Exists("/tmp/visor-prueba.display") And Now < limite
                 Threading.Thread.Sleep(50)
             End While
             Dim f = Mostrar(New frmPrincipal)
@@ -36,7 +35,7 @@ Public Class PruebasVisor
             f.Close()
             Assert.AreEqual("Hola cliente", Mostrar(New frmPrincipal).txtLinea1.Text)
         Finally
-            visor.Kill()
+            Diagnostics.Process.Start("pkill", "-f /tmp/visor-prueba").WaitForExit()
         End Try
     End Sub
 
