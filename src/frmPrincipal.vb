@@ -530,8 +530,8 @@ Public Class frmPrincipal
 
     ''' <summary>
     ''' Opens its own connection to informes.mdb and closes it after reading the first row of
-    ''' VariablesIniciales; with no row, both outputs stay empty. The local c_ConexionBD hides the
-    ''' field of the same name.
+    ''' VariablesIniciales, also when the read throws; with no row, both outputs stay empty. The
+    ''' local c_ConexionBD hides the field of the same name.
     ''' </summary>
     Sub ObtenerDisco_Procesador(ByRef disco As String, ByRef procesador As String)
         disco = ""
@@ -541,14 +541,17 @@ Public Class frmPrincipal
         Dim conexionLocal As OleDbConnection
         conexionLocal = New OleDbConnection(StrConeccionAccesoDatos)
         conexionLocal.Open()
-        Dim c_ConexionBD As New Utilidades.ConexionBD(conexionLocal)
-        Dim datosConsulta As DataTableReader
-        datosConsulta = c_ConexionBD.ConsultaBD_DataTableReader("Select * from VariablesIniciales")
-        If datosConsulta.Read Then
-            disco = datosConsulta("Disco")
-            procesador = datosConsulta("Procesador")
-        End If
-        conexionLocal.Close()
+        Try
+            Dim c_ConexionBD As New Utilidades.ConexionBD(conexionLocal)
+            Dim datosConsulta As DataTableReader
+            datosConsulta = c_ConexionBD.ConsultaBD_DataTableReader("Select * from VariablesIniciales")
+            If datosConsulta.Read Then
+                disco = datosConsulta("Disco")
+                procesador = datosConsulta("Procesador")
+            End If
+        Finally
+            conexionLocal.Close()
+        End Try
 
     End Sub
 End Class
